@@ -89,7 +89,7 @@ Public Class Form1
     ''' "&lt;bed&gt;_&lt;code&gt;". Receivers has one folder per receiver
     ''' "&lt;address&gt;_&lt;group&gt;".
     ''' </summary>
-    Dim BolnicaPath As String = "c:\ProgramData\BolnicaNew"
+    Dim BolnicaPath As String = Environ("ProgramData") + "\BolnicaNew"
     Dim EventLogFile As String = BolnicaPath + "\EventLog.txt"
     Dim SystemSetFile As String = BolnicaPath + "\SystemSet.txt"
     Dim ReceiversDir As String = BolnicaPath + "\Receivers"
@@ -371,7 +371,7 @@ Public Class Form1
             ' Slot 9 is the last one requested, so its reply marks the table as loaded.
             If num = 9 Then TEL_READ = True
             If GSMData(1) = "=" Then
-                Dim pos As Integer = InStr(GSMData, ":", 1)
+                Dim pos As Integer = InStr(GSMData, ":", CompareMethod.Text)
                 ' The one-based position of ':' minus 1 is its zero-based index, so pos + 1 to pos
                 ' + 4 are the four flag characters and Mid(3, pos - 2) is the number.
                 If pos > 1 Then pos -= 1

@@ -1,0 +1,151 @@
+''' <summary>
+''' Test helper: the program started as the README starts it, through the serial bridge, on a fresh data
+''' folder, with the device stand-ins on the far ends of its two pty pairs.
+''' </summary>
+Public Class Ward
+    Implements IDisposable
+
+    ' The data folder's path must hold no digit (NOTES).
+    Public ReadOnly Data As String = "/tmp/ward" + New String(Enumerable.Range(0, 10).Select(Function(i) ChrW(AscW("a") + Rnd() * 25)).ToArray())
+    Public ReadOnly Folder As String = Data + "/BolnicaNew"
+    Public ReadOnly Bus As Stubs.Bus
+    Public ReadOnly Dialer As Stubs.Dialer
+    Public ReadOnly Printed As New StringWriter
+    Public Program As Form1
+    Private ReadOnly Pairs As New List(Of Process)
+    Public Const Settings As String = "WalkTime=1, PassWord=1234, ComName={0}/rs485, Lang=0, GSMName={0}/gsm,GSMCALL=1,SPP=111111111,"
+
+    ''' <summary>
+    ''' Settings is SystemSet.txt with {0} for the folder of the ports; Nothing leaves the data folder empty.
+    ''' </summary>
+    Public Sub New(Optional ByVal SystemSet As String = Settings)
+        Directory.CreateDirectory(Data)
+        Pair("rs485")
+        Pair("gsm")
+        Bus = New Stubs.Bus(Data + "/rs485-bus", TextWriter.Synchronized(Printed))
+        Dialer = New Stubs.Dialer(Data + "/gsm-dialer", TextWriter.Synchronized(Printed))
+        If SystemSet Is Nothing Then Return
+        Make("SystemSet.txt", String.Format(SystemSet, Data))
+        ' Without this folder the program says "No Rooms defined" at each start.
+        Make("ButtonCodes")
+    End Sub
+
+    Private Sub Pair(ByVal Name As String)
+        Pairs.Add(Process.Start("socat", String.Format("pty,raw,echo=0,link={0}/{1} pty,raw,echo=0,link={0}/{1}-{2}", Data, Name, If(Name = "gsm", "dialer", "bus"))))
+        WaitFor(Function() File.Exists(Data + "/" + Name) And File.Exists(Data + "/" + Name + If(Name = "gsm", "-dialer", "-bus")))
+    End Sub
+
+    ''' <summary>A folder under the data folder, or a file where Content is given.</summary>
+    Public Sub Make(ByVal Name As String, Optional ByVal Content As String = Nothing)
+        If Content Is Nothing Then
+            Directory.CreateDirectory(Folder + "/" + Name)
+        Else
+            Directory.CreateDirectory(Path.GetDirectoryName(Folder + "/" + Name))
+            File.WriteAllText(Folder + "/" + Name, Content)
+        End If
+    End Sub
+
+    ''' <summary>Starts the program on its own STA thread; with settings present, waits for its main window.</summary>
+    Public Sub Start()
+        Dim Before As List(Of Form1) = Application.OpenForms.OfType(Of Form1).ToList()
+        Environment.SetEnvironmentVariable("ProgramData", Data)
+        Dim UI As New Thread(Sub() Stubs.Bridge.Run({})) With {.IsBackground = True}
+        UI.SetApartmentState(ApartmentState.STA)
+        UI.Start()
+        If File.Exists(Folder + "/SystemSet.txt") Then
+            WaitFor(Function() Application.OpenForms.OfType(Of Form1).Any(Function(F) Not Before.Contains(F) AndAlso F.Visible))
+            Program = Application.OpenForms.OfType(Of Form1).First(Function(F) Not Before.Contains(F))
+        End If
+    End Sub
+
+    Public Shared Sub WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 10)
+        Dim Limit As Date = Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Now > Limit Then Throw New TimeoutException("waited " + Seconds.ToString + " s")
+            Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>The open dialog of type T, once it shows.</summary>
+    Public Function Dialog(Of T As Form)(Optional ByVal Seconds As Integer = 10) As T
+        WaitFor(Function() Application.OpenForms.OfType(Of T).Any(Function(F) F.Visible), Seconds)
+        Dim Found As T = Application.OpenForms.OfType(Of T).First(Function(F) F.Visible)
+        If Program Is Nothing AndAlso Application.OpenForms.OfType(Of Form1).Any() Then Program = Application.OpenForms.OfType(Of Form1).Last()
+        Return Found
+    End Function
+
+    ''' <summary>Runs Action on the thread of Form, as a click or a keystroke there would.</summary>
+    Public Shared Sub [On](ByVal Form As Control, ByVal Action As Action)
+        Form.Invoke(Action)
+    End Sub
+
+    ''' <summary>Clicks a menu item of the main window without waiting for the dialog it opens.</summary>
+    Public Sub Click(ByVal Item As ToolStripItem)
+        Program.BeginInvoke(New Action(AddressOf Item.PerformClick))
+    End Sub
+
+    ''' <summary>The text of the message box that shows, which is then closed with OK.</summary>
+    Public Function Message(Optional ByVal Seconds As Integer = 10) As String
+        WaitFor(Function() Application.OpenForms.Cast(Of Form).Any(Function(F) F.GetType().Name = "MessageBoxForm" AndAlso F.Visible), Seconds)
+        Dim Box As Form = Application.OpenForms.Cast(Of Form).First(Function(F) F.GetType().Name = "MessageBoxForm" AndAlso F.Visible)
+        Dim Text As String = Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box)
+        [On](Box, Sub() Box.DialogResult = DialogResult.OK)
+        WaitFor(Function() Not Box.Visible)
+        Return Text
+    End Function
+
+    ''' <summary>The event log's lines.</summary>
+    Public Function Log() As String()
+        Return File.ReadAllLines(Folder + "/EventLog.txt")
+    End Function
+
+    <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(ByVal Name As IntPtr) As IntPtr
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XInternAtom(ByVal Display As IntPtr, ByVal Name As String, ByVal OnlyIfExists As Boolean) As Long
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XSendEvent(ByVal Display As IntPtr, ByVal Window As Long, ByVal Propagate As Boolean, ByVal Mask As Long, ByVal [Event]() As Long) As Integer
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XCloseDisplay(ByVal Display As IntPtr) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Asks the window titled Title to close as a window manager's close button does: Xvfb has no window
+    ''' manager, so the WM_DELETE_WINDOW message goes straight to the window.
+    ''' </summary>
+    Public Shared Sub CloseWindow(ByVal Title As String)
+        Dim Search As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name """ + Title + """") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+        Dim Window As Long = CLng(Search.StandardOutput.ReadLine())
+        Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim ClientMessage(23) As Long
+        ClientMessage(0) = 33
+        ClientMessage(4) = Window
+        ClientMessage(5) = XInternAtom(Display, "WM_PROTOCOLS", False)
+        ClientMessage(6) = 32
+        ClientMessage(7) = XInternAtom(Display, "WM_DELETE_WINDOW", False)
+        XSendEvent(Display, Window, False, 0, ClientMessage)
+        XCloseDisplay(Display)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim Main As Form1 = Program
+        If Main IsNot Nothing AndAlso Not Main.IsDisposed Then
+            [On](Main, Sub()
+                           Main.MyCom.PortClose()
+                           Main.GSMcom.PortClose()
+                           Main.MyTimer.Stop()
+                           ' Closing Form1 ends the process (End): it closes here without its closing handler.
+                           Dim Closing As MethodInfo = GetType(Form1).GetMethod("Form1_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
+                           RemoveHandler Main.FormClosing, [Delegate].CreateDelegate(GetType(FormClosingEventHandler), Main, Closing)
+                           For Each Open As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                               Open.Close()
+                           Next
+                       End Sub)
+        End If
+        Bus.Close()
+        Dialer.Close()
+        For Each Socat As Process In Pairs
+            Socat.Kill()
+        Next
+        Directory.Delete(Data, True)
+    End Sub
+End Class
