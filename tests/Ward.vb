@@ -13,6 +13,7 @@ Public Class Ward
     Public ReadOnly Printed As New StringWriter
     Public Program As Form1
     Private ReadOnly Pairs As New List(Of Process)
+    Private UI As Thread
     Public Const Settings As String = "WalkTime=1, PassWord=1234, ComName={0}/rs485, Lang=0, GSMName={0}/gsm,GSMCALL=1,SPP=111111111,"
 
     ''' <summary>
@@ -49,7 +50,7 @@ Public Class Ward
     Public Sub Start()
         Dim Before As List(Of Form1) = Application.OpenForms.OfType(Of Form1).ToList()
         Environment.SetEnvironmentVariable("ProgramData", Data)
-        Dim UI As New Thread(Sub() Stubs.Bridge.Run({})) With {.IsBackground = True}
+        UI = New Thread(Sub() Stubs.Bridge.Run({})) With {.IsBackground = True}
         UI.SetApartmentState(ApartmentState.STA)
         UI.Start()
         If File.Exists(Folder + "/SystemSet.txt") Then
@@ -61,7 +62,7 @@ Public Class Ward
     Public Shared Sub WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 10)
         Dim Limit As Date = Now.AddSeconds(Seconds)
         Do Until Condition()
-            If Now > Limit Then Throw New TimeoutException("waited " + Seconds.ToString + " s")
+            If Now > Limit Then Throw New TimeoutException("waited " + Seconds.ToString + " s; open: " + String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(F) F.GetType().Name + " " + F.Text + " " + CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(F)))))
             Thread.Sleep(50)
         Loop
     End Sub
@@ -92,6 +93,22 @@ Public Class Ward
         [On](Box, Sub() Box.DialogResult = DialogResult.OK)
         WaitFor(Function() Not Box.Visible)
         Return Text
+    End Function
+
+    ''' <summary>Logs in through Tools > Login.</summary>
+    Public Sub Login()
+        Click(Program.LoginToolStripMenuItem)
+        Dim Box As Login = Dialog(Of Login)()
+        [On](Box, Sub()
+                      Box.TextBox1.Text = "1234"
+                      Box.Button1.PerformClick()
+                  End Sub)
+        WaitFor(Function() Program.EditButtonToolStripMenuItem.Enabled)
+    End Sub
+
+    ''' <summary>The panel that Redrow drew for the room.</summary>
+    Public Function Room(ByVal Sector As Integer, ByVal Number As Integer) As Room_N
+        Return Program.Controls.OfType(Of Room_N).Single(Function(R) R.Label1.Text.EndsWith(" " + Sector.ToString) AndAlso R.Label2.Text.EndsWith(" " + Number.ToString))
     End Function
 
     ''' <summary>The event log's lines.</summary>
@@ -126,9 +143,20 @@ Public Class Ward
         XCloseDisplay(Display)
     End Sub
 
+    ''' <summary>Closes a dialog as its window's close button does.</summary>
+    Public Shared Sub Cancel(ByVal Dialog As Form)
+        [On](Dialog, Sub() If Dialog.Modal Then Dialog.DialogResult = DialogResult.Cancel Else Dialog.Close())
+        WaitFor(Function() Not Dialog.Visible)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim Main As Form1 = Program
         If Main IsNot Nothing AndAlso Not Main.IsDisposed Then
+            ' Dialogs close one at a time, so that the code after each ShowDialog runs while the data is there.
+            Do While Application.OpenForms.Count > 1
+                Dim Open As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                Cancel(Open)
+            Loop
             [On](Main, Sub()
                            Main.MyCom.PortClose()
                            Main.GSMcom.PortClose()
@@ -136,10 +164,10 @@ Public Class Ward
                            ' Closing Form1 ends the process (End): it closes here without its closing handler.
                            Dim Closing As MethodInfo = GetType(Form1).GetMethod("Form1_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
                            RemoveHandler Main.FormClosing, [Delegate].CreateDelegate(GetType(FormClosingEventHandler), Main, Closing)
-                           For Each Open As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                               Open.Close()
-                           Next
+                           Main.Close()
                        End Sub)
+            ' A program left running would take the next one's X events.
+            Assert.True(UI.Join(5000), "the program's thread did not end")
         End If
         Bus.Close()
         Dialer.Close()
