@@ -12,7 +12,7 @@ Public Class Ward
     Public ReadOnly Dialer As Stubs.Dialer
     Public ReadOnly Printed As New StringWriter
     Public Program As Form1
-    Private ReadOnly Pairs As New List(Of Process)
+    Public ReadOnly Pairs As New List(Of Process)
     Private UI As Thread
     Public Const Settings As String = "WalkTime=1, PassWord=1234, ComName={0}/rs485, Lang=0, GSMName={0}/gsm,GSMCALL=1,SPP=111111111,"
 
@@ -172,7 +172,7 @@ Public Class Ward
         Bus.Close()
         Dialer.Close()
         For Each Socat As Process In Pairs
-            Socat.Kill()
+            If Not Socat.HasExited Then Socat.Kill()
         Next
         Directory.Delete(Data, True)
     End Sub

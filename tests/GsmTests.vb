@@ -1,0 +1,62 @@
+Public Class GsmTests
+    ''' <summary>J15: the phone book read from the dialer shows per sector, an empty number too; a
+    ''' changed slot is written back.</summary>
+    <Fact>
+    Public Sub PhoneBookIsReadAndAChangedSlotWritten()
+        Using Ward As New Ward()
+            Ward.Dialer.Numbers(3) = "123"
+            Ward.Dialer.Flags(3) = "1010"
+            Ward.Dialer.Flags(5) = "0100"
+            Ward.Start()
+            Ward.Login()
+            Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("TLR9"))
+            Thread.Sleep(1000)
+            Ward.Click(Ward.Program.GSMSettingsToolStripMenuItem)
+            Dim Book As GSMSettings = Ward.Dialog(Of GSMSettings)()
+            Dim Shown As Func(Of Object()) = Function() {Book.TelBox.Text, Book.DialBox.Checked, Book.AlarmSMSBox.Checked, Book.SysSMSBox.Checked}
+            Ward.On(Book, Sub() Book.SectorTextBox.Text = "5")
+            Assert.Equal({"", False, True, False}, Shown())
+            Ward.On(Book, Sub() Book.SectorTextBox.Text = "3")
+            Assert.Equal({"123", True, False, True}, Shown())
+            Ward.On(Book, Sub()
+                              Book.TelBox.Text = "456"
+                              Book.SaveButton.PerformClick()
+                          End Sub)
+            Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("TLW3=456:1010"))
+            Assert.Equal("456", Ward.Dialer.Numbers(3))
+        End Using
+    End Sub
+
+    ''' <summary>J16: the menu box follows the dialer: SIM out, SIM back, then no answer at all.</summary>
+    <Fact>
+    Public Sub StatusFollowsTheDialer()
+        Using Ward As New Ward()
+            Ward.Start()
+            Dim Status As ToolStripTextBox = Ward.Program.GSMToolStripTextBox
+            Ward.Dialer.NoSim = True
+            Ward.WaitFor(Function() Status.Text = "GSM SIM PROBLEM!")
+            Ward.Dialer.NoSim = False
+            Ward.WaitFor(Function() Status.Text = "GSM OK!")
+            Ward.Dialer.Close()
+            Ward.WaitFor(Function() Status.Text = "GSM COM PROBLEM!", 20)
+            Assert.Equal(Color.Red, Status.BackColor)
+        End Using
+    End Sub
+
+    ''' <summary>J17: when the RS-485 port fails the program logs it, sends one system message, says so
+    ''' and reopens System Settings.</summary>
+    <Fact>
+    Public Sub PortFailureIsReportedAndSettingsReopen()
+        Using Ward As New Ward()
+            Ward.Start()
+            Ward.WaitFor(Function() Ward.Bus.Heard.Contains("$000LC1FFF"))
+            Ward.Pairs(0).Kill()
+            Assert.Equal("COM Port problem", Ward.Message())
+            Ward.Cancel(Ward.Dialog(Of SysSettings)())
+            Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("SYS=RS-485 Com-port problem!"))
+            Thread.Sleep(2000)
+            Assert.Single(Ward.Dialer.Heard.Where(Function(Line) Line = "SYS=RS-485 Com-port problem!"))
+            Assert.Contains(" -  Port Problem!      " + vbTab + "3", Ward.Log().Last())
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,75 @@
+Public Class ReceiverTests
+    ''' <summary>J11: each receiver shows its address and buzzes while its dialog sets its group 1 to 9;
+    ''' the folder is renamed and the group stored in the receiver.</summary>
+    <Fact>
+    Public Sub EditGroupsStoresEachReceiversGroup()
+        Using Ward As New Ward()
+            Ward.Make("Receivers/1_0")
+            Ward.Make("Receivers/2_3")
+            Ward.Bus.Add(1, 0)
+            Ward.Bus.Add(2, 3)
+            Ward.Start()
+            Ward.Login()
+            Ward.Click(Ward.Program.EditReceiverToolStripMenuItem)
+            Dim Edit As AddRcvForm = Ward.Dialog(Of AddRcvForm)()
+            Assert.Equal({1, 0}, {CInt(Edit.RcvNomber), CInt(Edit.MyGroup)})
+            Ward.On(Edit, Sub()
+                              Edit.TextBox1.Text = "4"
+                              Edit.Button1.PerformClick()
+                          End Sub)
+            Ward.WaitFor(Function() Edit.Visible AndAlso Edit.RcvNomber = 2)
+            Assert.Equal("3", Edit.TextBox1.Text)
+            Ward.Program.BeginInvoke(New Action(Sub()
+                                                    Edit.TextBox1.Text = "12"
+                                                    Edit.Button1.PerformClick()
+                                                End Sub))
+            Assert.Equal("Chose Group from 1 to 9!", Ward.Message())
+            Assert.True(Edit.Visible)
+            Ward.On(Edit, Sub()
+                              Edit.TextBox1.Text = "3"
+                              Edit.Button1.PerformClick()
+                          End Sub)
+            Ward.WaitFor(Function() Ward.Bus.Heard.Contains("$302LC1FFF,1"))
+            Assert.Equal({"1_4", "2_3"}, Directory.GetDirectories(Ward.Folder + "/Receivers").Select(Function(D) Path.GetFileName(D)).OrderBy(Function(D) D))
+            Assert.Equal({"$001LC11", "$001PY40", "$001WR3E04", "$001PY00", "$001WRFE04", "$401LC1FFF,1"}, Ward.Bus.Heard.Where(Function(Line) Line.Substring(2, 2) = "01" AndAlso Not Line.Contains("TS")))
+            Assert.Equal(4, Ward.Bus.Receivers(0).Group)
+        End Using
+    End Sub
+
+    ''' <summary>J12: Reset Receivers leaves only the folder 1_0 and makes every receiver forget its address.</summary>
+    <Fact>
+    Public Sub ResetReceiversForgetsAddresses()
+        Using Ward As New Ward()
+            Ward.Make("Receivers/1_3")
+            Ward.Make("Receivers/2_3")
+            Ward.Bus.Add(1, 3)
+            Ward.Bus.Add(2, 3)
+            Ward.Start()
+            Ward.Login()
+            Ward.On(Ward.Program, AddressOf Ward.Program.ResetReceiversToolStripMenuItem.PerformClick)
+            Assert.Equal({"1_0"}, Directory.GetDirectories(Ward.Folder + "/Receivers").Select(Function(D) Path.GetFileName(D)))
+            Ward.WaitFor(Function() Ward.Bus.Heard.Contains("$000SS0"))
+        End Using
+    End Sub
+
+    ''' <summary>J13: a silent receiver is reported once, to the window and the dialer, and "Connected"
+    ''' when it answers again; while logged in a new receiver is found and gets its folder.</summary>
+    <Fact>
+    Public Sub BusSupervisesAndDiscoversReceivers()
+        Using Ward As New Ward()
+            Ward.Make("Receivers/1_3")
+            Dim Receiver As Stubs.Bus.Receiver = Ward.Bus.Add(1, 3)
+            Ward.Start()
+            Receiver.Silent = True
+            Ward.WaitFor(Function() Ward.Program.ToolStripTextBox1.Text = "Receiver 1 missed!")
+            Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("SYS=Receiver 1 missed!"))
+            Thread.Sleep(3000)
+            Assert.Equal(1, Ward.Dialer.Heard.Where(Function(Line) Line = "SYS=Receiver 1 missed!").Count())
+            Receiver.Silent = False
+            Ward.WaitFor(Function() Ward.Program.ToolStripTextBox1.Text = "Connected")
+            Ward.Login()
+            Ward.Bus.Add(0, 0)
+            Ward.WaitFor(Function() Directory.Exists(Ward.Folder + "/Receivers/2_0") And Ward.Bus.Heard.Contains("$002LC102"))
+        End Using
+    End Sub
+End Class
