@@ -2,6 +2,8 @@
 ' displays and buzzers, on the far end of the program's RS-485 pty. It answers as NOTES' protocol says
 ' and prints each display text and buzzer state as it changes.
 Public Class Bus
+    Inherits Device
+
     Public Class Receiver
         ''' <summary>0 until the receiver has an address.</summary>
         Public Address As Integer
@@ -12,20 +14,11 @@ Public Class Bus
     End Class
 
     Public ReadOnly Receivers As New List(Of Receiver)
-    ''' <summary>Every line the program sent, in order.</summary>
-    Public ReadOnly Heard As New List(Of String)
     Private ReadOnly Shown As New Dictionary(Of String, String)
-    Private ReadOnly Port As New SerialPort
-    Private ReadOnly Out As TextWriter
 
     Public Sub New(ByVal PortName As String, ByVal Out As TextWriter)
-        Me.Out = Out
-        Port.PortName = PortName
-        Port.BaudRate = 19200
-        Port.NewLine = vbCrLf
-        Port.Open()
-        Dim Reader As New Thread(AddressOf Listen) With {.IsBackground = True}
-        Reader.Start()
+        MyBase.New(PortName, 19200, Out)
+        Open()
     End Sub
 
     Public Function Add(ByVal Address As Integer, ByVal Group As Integer) As Receiver
@@ -42,10 +35,6 @@ Public Class Bus
         End SyncLock
     End Sub
 
-    Public Sub Close()
-        Port.Close()
-    End Sub
-
     Public Sub PrintState()
         SyncLock Me
             For Each Rcv As Receiver In Receivers
@@ -57,28 +46,11 @@ Public Class Bus
         End SyncLock
     End Sub
 
-    Private Sub Listen()
-        Do
-            Dim Line As String
-            Try
-                Line = Port.ReadLine()
-            Catch ex As Exception
-                Exit Sub
-            End Try
-            Dim Answer As String
-            SyncLock Me
-                Heard.Add(Line)
-                Answer = Answer_To(Line)
-            End SyncLock
-            If Answer IsNot Nothing Then Port.Write(Answer + vbCrLf)
-        Loop
-    End Sub
-
     ''' <summary>
     ''' "$" + group (1 hex digit) + address (2 hex digits) + body. Address 00 is a broadcast and gets no
     ''' answer; a receiver answers its own address with "$&lt;g&gt;&lt;aa&gt;OK".
     ''' </summary>
-    Private Function Answer_To(ByVal Line As String) As String
+    Protected Overrides Function Answer_To(ByVal Line As String) As String
         Dim Start As Integer = Line.IndexOf("$")
         If Start < 0 OrElse Line.Length < Start + 4 Then Return Nothing
         Dim Group As Integer = Convert.ToInt32(Line.Substring(Start + 1, 1), 16)

@@ -2,31 +2,20 @@
 ' program's GSM pty. It answers as NOTES' protocol says and prints, for each alarm and system message,
 ' the slots it would call or text by their flags.
 Public Class Dialer
+    Inherits Device
+
     Public ReadOnly Numbers(9) As String
     ''' <summary>Four flags a slot, "0" or "1": dial, alarm SMS, system SMS, relay.</summary>
     Public ReadOnly Flags(9) As String
     Public NoSim As Boolean
-    ''' <summary>Every line the program sent, in order.</summary>
-    Public ReadOnly Heard As New List(Of String)
-    Private ReadOnly Port As New SerialPort
-    Private ReadOnly Out As TextWriter
 
     Public Sub New(ByVal PortName As String, ByVal Out As TextWriter)
-        Me.Out = Out
+        MyBase.New(PortName, 9600, Out)
         For n = 0 To 9
             Numbers(n) = ""
             Flags(n) = "0000"
         Next
-        Port.PortName = PortName
-        Port.BaudRate = 9600
-        Port.NewLine = vbCrLf
-        Port.Open()
-        Dim Reader As New Thread(AddressOf Listen) With {.IsBackground = True}
-        Reader.Start()
-    End Sub
-
-    Public Sub Close()
-        Port.Close()
+        Open()
     End Sub
 
     Public Sub PrintState()
@@ -38,24 +27,7 @@ Public Class Dialer
         End SyncLock
     End Sub
 
-    Private Sub Listen()
-        Do
-            Dim Line As String
-            Try
-                Line = Port.ReadLine()
-            Catch ex As Exception
-                Exit Sub
-            End Try
-            Dim Answer As String
-            SyncLock Me
-                Heard.Add(Line)
-                Answer = Answer_To(Line)
-            End SyncLock
-            Port.Write(Answer + vbCrLf)
-        Loop
-    End Sub
-
-    Private Function Answer_To(ByVal Line As String) As String
+    Protected Overrides Function Answer_To(ByVal Line As String) As String
         If NoSim Then Return "NO SIM"
         If Line = "TS" Then Return "OK"
         If Line.StartsWith("TLR") Then
