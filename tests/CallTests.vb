@@ -76,7 +76,7 @@ Public Class CallTests
             Next
             Dim Shown As Func(Of String()) = Function() Ward.Bus.Heard.Where(Function(Line) Line.StartsWith("$300LC1")).Select(Function(Line) Line.Substring(7, 3)).ToArray()
             Dim Before As Integer = Shown().Length
-            Ward.WaitFor(Function() Shown().Length >= Before + 4)
+            Ward.WaitFor(Function() Shown().Length >= Before + 4, 20)
             Dim Turns As String() = Shown().Skip(Before).Take(4).ToArray()
             Dim First As Integer = Array.IndexOf({"FF7", "F42", "105"}, Turns(0))
             Assert.Equal(Enumerable.Range(First, 4).Select(Function(i) {"FF7", "F42", "105"}(i Mod 3)), Turns)
