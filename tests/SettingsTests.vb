@@ -1,12 +1,6 @@
 Public Class SettingsTests
     Private Shared Function OpenSettings(ByVal Ward As Ward, ByVal Password As String) As SysSettings
-        Ward.Click(Ward.Program.LoginToolStripMenuItem)
-        Dim Box As Login = Ward.Dialog(Of Login)()
-        Ward.On(Box, Sub()
-                         Box.TextBox1.Text = Password
-                         Box.Button1.PerformClick()
-                     End Sub)
-        Ward.WaitFor(Function() Ward.Program.SystemSetingsToolStripMenuItem.Enabled)
+        Ward.Login(Password)
         Ward.Click(Ward.Program.SystemSetingsToolStripMenuItem)
         Return Ward.Dialog(Of SysSettings)()
     End Function

@@ -10,7 +10,6 @@ Public Class Ward
     Public ReadOnly Folder As String = Data + "/BolnicaNew"
     Public ReadOnly Bus As Stubs.Bus
     Public ReadOnly Dialer As Stubs.Dialer
-    Public ReadOnly Printed As New StringWriter
     Public Program As Form1
     Public ReadOnly Pairs As New List(Of Process)
     Private UI As Thread
@@ -21,19 +20,19 @@ Public Class Ward
     ''' </summary>
     Public Sub New(Optional ByVal SystemSet As String = Settings)
         Directory.CreateDirectory(Data)
-        Pair("rs485")
-        Pair("gsm")
-        Bus = New Stubs.Bus(Data + "/rs485-bus", TextWriter.Synchronized(Printed))
-        Dialer = New Stubs.Dialer(Data + "/gsm-dialer", TextWriter.Synchronized(Printed))
+        Pair("rs485", "rs485-bus")
+        Pair("gsm", "gsm-dialer")
+        Bus = New Stubs.Bus(Data + "/rs485-bus", TextWriter.Null)
+        Dialer = New Stubs.Dialer(Data + "/gsm-dialer", TextWriter.Null)
         If SystemSet Is Nothing Then Return
         Make("SystemSet.txt", String.Format(SystemSet, Data))
         ' Without this folder the program says "No Rooms defined" at each start.
         Make("ButtonCodes")
     End Sub
 
-    Private Sub Pair(ByVal Name As String)
-        Pairs.Add(Process.Start("socat", String.Format("pty,raw,echo=0,link={0}/{1} pty,raw,echo=0,link={0}/{1}-{2}", Data, Name, If(Name = "gsm", "dialer", "bus"))))
-        WaitFor(Function() File.Exists(Data + "/" + Name) And File.Exists(Data + "/" + Name + If(Name = "gsm", "-dialer", "-bus")))
+    Private Sub Pair(ByVal Name As String, ByVal FarEnd As String)
+        Pairs.Add(Process.Start("socat", String.Format("pty,raw,echo=0,link={0}/{1} pty,raw,echo=0,link={0}/{2}", Data, Name, FarEnd)))
+        WaitFor(Function() File.Exists(Data + "/" + Name) And File.Exists(Data + "/" + FarEnd))
     End Sub
 
     ''' <summary>A folder under the data folder, or a file where Content is given.</summary>
@@ -96,11 +95,11 @@ Public Class Ward
     End Function
 
     ''' <summary>Logs in through Tools > Login.</summary>
-    Public Sub Login()
+    Public Sub Login(Optional ByVal Password As String = "1234")
         Click(Program.LoginToolStripMenuItem)
         Dim Box As Login = Dialog(Of Login)()
         [On](Box, Sub()
-                      Box.TextBox1.Text = "1234"
+                      Box.TextBox1.Text = Password
                       Box.Button1.PerformClick()
                   End Sub)
         WaitFor(Function() Program.EditButtonToolStripMenuItem.Enabled)
