@@ -1,8 +1,7 @@
 ' Base of the two device stand-ins, not part of the program: a serial port on the far end of one of the
 ' program's ptys that answers each line the program sends.
 Public MustInherit Class Device
-    ''' <summary>Every line the program sent, in order.</summary>
-    Public ReadOnly Heard As New List(Of String)
+    Private ReadOnly Lines As New List(Of String)
     Protected ReadOnly Out As TextWriter
     Private ReadOnly Port As New SerialPort
 
@@ -19,6 +18,15 @@ Public MustInherit Class Device
         Dim Reader As New Thread(AddressOf Listen) With {.IsBackground = True}
         Reader.Start()
     End Sub
+
+    ''' <summary>Every line the program sent so far, in order: a copy, as the reader thread goes on adding.</summary>
+    Public ReadOnly Property Heard As String()
+        Get
+            SyncLock Me
+                Return Lines.ToArray()
+            End SyncLock
+        End Get
+    End Property
 
     Public Sub Close()
         Port.Close()
@@ -37,7 +45,7 @@ Public MustInherit Class Device
             End Try
             Dim Answer As String
             SyncLock Me
-                Heard.Add(Line)
+                Lines.Add(Line)
                 Answer = Answer_To(Line)
             End SyncLock
             If Answer IsNot Nothing Then Port.Write(Answer + vbCrLf)

@@ -49,8 +49,8 @@ Public Class SettingsTests
                                   Settings.Sec2Point.SelectedIndex = 3
                                   Settings.Button1.PerformClick()
                               End Sub)
-            Ward.WaitFor(Function() File.ReadAllText(Ward.Folder + "/SystemSet.txt").StartsWith("WalkTime=5"))
-            Assert.Equal(String.Format("WalkTime=5, PassWord=Pw, ComName={0}/rs485, Lang=0, GSMName={0}/gsm,GSMCALL=0,SPP=131111111,", Ward.Data), File.ReadAllLines(Ward.Folder + "/SystemSet.txt")(0))
+            Ward.WaitFor(Function() String.Concat(Ward.Lines("SystemSet.txt")).StartsWith("WalkTime=5"))
+            Assert.Equal(String.Format("WalkTime=5, PassWord=Pw, ComName={0}/rs485, Lang=0, GSMName={0}/gsm,GSMCALL=0,SPP=131111111,", Ward.Data), Ward.Lines("SystemSet.txt")(0))
         End Using
     End Sub
 End Class

@@ -107,12 +107,27 @@ Public Class Ward
 
     ''' <summary>The panel that Redrow drew for the room.</summary>
     Public Function Room(ByVal Sector As Integer, ByVal Number As Integer) As Room_N
-        Return Program.Controls.OfType(Of Room_N).Single(Function(R) R.Label1.Text.EndsWith(" " + Sector.ToString) AndAlso R.Label2.Text.EndsWith(" " + Number.ToString))
+        ' Read on the program's thread, so that a Redrow under way is never seen half done.
+        Dim Found As Room_N = Nothing
+        [On](Program, Sub() Found = Program.Controls.OfType(Of Room_N).Single(Function(R) R.Label1.Text.EndsWith(" " + Sector.ToString) AndAlso R.Label2.Text.EndsWith(" " + Number.ToString)))
+        Return Found
     End Function
 
     ''' <summary>The event log's lines.</summary>
     Public Function Log() As String()
-        Return File.ReadAllLines(Folder + "/EventLog.txt")
+        Return Lines("EventLog.txt")
+    End Function
+
+    ''' <summary>The lines of a file of the ward, read while letting the program write it: Mono refuses
+    ''' a writer while File.ReadAllLines holds the file.</summary>
+    Public Function Lines(ByVal Name As String) As String()
+        Dim Read As New List(Of String)
+        Using Reader As New StreamReader(New FileStream(Folder + "/" + Name, FileMode.Open, FileAccess.Read, FileShare.ReadWrite Or FileShare.Delete))
+            Do Until Reader.EndOfStream
+                Read.Add(Reader.ReadLine())
+            Loop
+        End Using
+        Return Read.ToArray()
     End Function
 
     <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(ByVal Name As IntPtr) As IntPtr
@@ -160,6 +175,8 @@ Public Class Ward
                            Main.MyCom.PortClose()
                            Main.GSMcom.PortClose()
                            Main.MyTimer.Stop()
+                           ' A looping alarm sound would keep Mono from ending after the last test.
+                           WindowsApplication1.My.Computer.Audio.Stop()
                            ' Closing Form1 ends the process (End): it closes here without its closing handler.
                            Dim Closing As MethodInfo = GetType(Form1).GetMethod("Form1_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
                            RemoveHandler Main.FormClosing, [Delegate].CreateDelegate(GetType(FormClosingEventHandler), Main, Closing)
