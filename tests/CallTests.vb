@@ -4,8 +4,7 @@ Public Class CallTests
     Private Shared Function Ward(Optional ByVal Immediately As Boolean = True) As Ward
         Dim Started As New Ward(Ward.Settings.Replace("GSMCALL=1", If(Immediately, "GSMCALL=1", "GSMCALL=0")))
         Started.Make("ButtonCodes/03_12/1_" + Code, " ")
-        Started.Make("Receivers/1_3")
-        Started.Bus.Add(1, 3)
+        Started.Receiver(1, 3)
         Started.Start()
         Return Started
     End Function
@@ -67,8 +66,7 @@ Public Class CallTests
             For Each Room As Integer In {7, 42, 105}
                 Ward.Make("ButtonCodes/03_" + Room.ToString + "/1_" + Room.ToString.PadLeft(16, "C"c), " ")
             Next
-            Ward.Make("Receivers/1_3")
-            Ward.Bus.Add(1, 3)
+            Ward.Receiver(1, 3)
             Ward.Start()
             For Each Room As Integer In {7, 42, 105}
                 Ward.Bus.Press(1, Room.ToString.PadLeft(16, "C"c), "0")

@@ -4,10 +4,8 @@ Public Class ReceiverTests
     <Fact>
     Public Sub EditGroupsStoresEachReceiversGroup()
         Using Ward As New Ward()
-            Ward.Make("Receivers/1_0")
-            Ward.Make("Receivers/2_3")
-            Ward.Bus.Add(1, 0)
-            Ward.Bus.Add(2, 3)
+            Ward.Receiver(1, 0)
+            Ward.Receiver(2, 3)
             Ward.Start()
             Ward.Login()
             Ward.Click(Ward.Program.EditReceiverToolStripMenuItem)
@@ -40,10 +38,8 @@ Public Class ReceiverTests
     <Fact>
     Public Sub ResetReceiversForgetsAddresses()
         Using Ward As New Ward()
-            Ward.Make("Receivers/1_3")
-            Ward.Make("Receivers/2_3")
-            Ward.Bus.Add(1, 3)
-            Ward.Bus.Add(2, 3)
+            Ward.Receiver(1, 3)
+            Ward.Receiver(2, 3)
             Ward.Start()
             Ward.Login()
             Ward.On(Ward.Program, AddressOf Ward.Program.ResetReceiversToolStripMenuItem.PerformClick)
@@ -57,8 +53,7 @@ Public Class ReceiverTests
     <Fact>
     Public Sub BusSupervisesAndDiscoversReceivers()
         Using Ward As New Ward()
-            Ward.Make("Receivers/1_3")
-            Dim Receiver As Stubs.Bus.Receiver = Ward.Bus.Add(1, 3)
+            Dim Receiver As Stubs.Bus.Receiver = Ward.Receiver(1, 3)
             Ward.Start()
             Receiver.Silent = True
             Ward.WaitFor(Function() Ward.Program.ToolStripTextBox1.Text = "Receiver 1 missed!")

@@ -89,8 +89,7 @@ Public Class RoomTests
     Public Sub BedButtonIsLearnedReplacedAndRemoved()
         Using Ward As New Ward()
             Ward.Make("ButtonCodes/03_12")
-            Ward.Make("Receivers/1_3")
-            Ward.Bus.Add(1, 3)
+            Ward.Receiver(1, 3)
             Ward.Start()
             Ward.Login()
             Dim Beds As String = Ward.Folder + "/ButtonCodes/03_12"

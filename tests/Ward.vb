@@ -45,6 +45,12 @@ Public Class Ward
         End If
     End Sub
 
+    ''' <summary>A receiver that the program knows from its folder and that answers on the bus.</summary>
+    Public Function Receiver(ByVal Address As Integer, ByVal Group As Integer) As Stubs.Bus.Receiver
+        Make("Receivers/" + Address.ToString + "_" + Group.ToString)
+        Return Bus.Add(Address, Group)
+    End Function
+
     ''' <summary>Starts the program on its own STA thread; with settings present, waits for its main window.</summary>
     Public Sub Start()
         Dim Before As List(Of Form1) = Application.OpenForms.OfType(Of Form1).ToList()
