@@ -22,6 +22,7 @@ Public Class AddRoom
     End Property
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        MyValF = CShort(ComboBox1.SelectedItem)
         If MyValF > 0 AndAlso MyValR > 0 Then
             ' Setting DialogResult closes the modal dialog. Button1 is the AcceptButton, so Enter
             ' also lands here.
