@@ -1,6 +1,6 @@
 ' RS-485 bus stand-in, not part of the program: the ward's receivers with their bed buttons, sector
-' displays and buzzers, on the far end of the program's RS-485 pty. It answers as NOTES' protocol says
-' and prints each display text and buzzer state as it changes.
+' displays and buzzers, on the far end of the program's RS-485 pty. It answers as the program's RS-485
+' protocol says and prints each display text and buzzer state as it changes.
 Public Class Bus
     Inherits Device
 

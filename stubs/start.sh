@@ -9,7 +9,7 @@ DATA=${DATA:-$HOME/nursecall}
 mkdir -p "$PORTS" "$DATA"
 dotnet build "$here/Stubs.vbproj" -v q -nologo >/dev/null
 bin="$here/bin/Debug/net48"
-# Mono always sets RTS, which a pty refuses: set_signal then answers from libc (see NOTES).
+# Mono always sets RTS, which a pty refuses: set_signal then answers from libc.
 sed '0,/<dllmap dll="MonoPosixHelper"/s||<dllmap dll="MonoPosixHelper" os="!windows"><dllentry dll="libc.so.6" name="set_signal" target="abs"/></dllmap>\n&|' /etc/mono/config > "$PORTS/mono.config"
 socat pty,raw,echo=0,link="$PORTS/rs485" pty,raw,echo=0,link="$PORTS/rs485-bus" & bus=$!
 socat pty,raw,echo=0,link="$PORTS/gsm" pty,raw,echo=0,link="$PORTS/gsm-dialer" & gsm=$!

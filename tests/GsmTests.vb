@@ -44,19 +44,22 @@ Public Class GsmTests
     End Sub
 
     ''' <summary>J17: when the RS-485 port fails the program logs it, sends one system message, says so
-    ''' and reopens System Settings.</summary>
+    ''' and reopens System Settings; the GSM link goes on while the message stays open.</summary>
     <Fact>
     Public Sub PortFailureIsReportedAndSettingsReopen()
         Using Ward As New Ward()
             Ward.Start()
             Ward.WaitFor(Function() Ward.Bus.Heard.Contains("$000LC1FFF"))
             Ward.Pairs(0).Kill()
+            Ward.WaitFor(Function() Ward.Log().Last().Contains(" -  Port Problem!      " + vbTab + "3"))
+            ' Long enough for GSM_RS's four TS checks, which the dialer answers only if the bridge reads them.
+            Thread.Sleep(8000)
+            Assert.Equal("GSM OK!", Ward.Program.GSMToolStripTextBox.Text)
             Assert.Equal("COM Port problem", Ward.Message())
             Ward.Cancel(Ward.Dialog(Of SysSettings)())
             Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("SYS=RS-485 Com-port problem!"))
             Thread.Sleep(2000)
             Assert.Single(Ward.Dialer.Heard.Where(Function(Line) Line = "SYS=RS-485 Com-port problem!"))
-            Assert.Contains(" -  Port Problem!      " + vbTab + "3", Ward.Log().Last())
         End Using
     End Sub
 End Class

@@ -5,7 +5,7 @@
 Public Class Ward
     Implements IDisposable
 
-    ' The data folder's path must hold no digit (NOTES).
+    ' The data folder's path must hold no digit: under Mono IndexE reads the first digits of the whole path.
     Public ReadOnly Data As String = "/tmp/ward" + New String(Enumerable.Range(0, 10).Select(Function(i) ChrW(AscW("a") + Rnd() * 25)).ToArray())
     Public ReadOnly Folder As String = Data + "/BolnicaNew"
     Public ReadOnly Bus As Stubs.Bus

@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Builds the program, the stand-ins and the tests, and runs every test under Mono on $DISPLAY
-# (Xvfb's), with Mono's config bridged for ptys (NOTES). Ends with "N passed, N failed".
+# (Xvfb's), with Mono's config bridged for ptys. Ends with "N passed, N failed".
 set -e
 root=$(cd "$(dirname "$0")/.." && pwd)
 dotnet build "$root/tests/Tests.vbproj" -v q -nologo
