@@ -50,7 +50,7 @@ Public Class RoomTests
                 Ward.Click(Ward.Program.AddRoomToolStripMenuItem)
                 Dim Add As AddRoom = Ward.Dialog(Of AddRoom)()
                 Ward.On(Add, Sub()
-                                 ' Room 12 is typed before its sector is picked, room 5 after.
+                                 ' Room 12 is typed before its sector is picked, room 5 after its sector.
                                  If Room = "12" Then Add.TextBox1.Text = Room
                                  Add.ComboBox1.SelectedItem = If(Room = "12", "3", "2")
                                  Add.TextBox1.Text = Room
