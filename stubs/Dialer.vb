@@ -1,6 +1,6 @@
 ' GSM dialer stand-in, not part of the program: a phone book of slots 0 to 9 on the far end of the
-' program's GSM pty. It answers as the program's GSM protocol says and prints, for each alarm and system message,
-' the slots it would call or text by their flags.
+' program's GSM pty. It answers as the program's GSM protocol says and prints, for each alarm and system
+' message, the slots it would call or text by their flags.
 Public Class Dialer
     Inherits Device
 
