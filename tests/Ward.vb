@@ -6,7 +6,8 @@ Public Class Ward
     Implements IDisposable
 
     ' The data folder's path must hold no digit: under Mono IndexE reads the first digits of the whole path.
-    Public ReadOnly Data As String = "/tmp/ward" + New String(Enumerable.Range(0, 10).Select(Function(i) ChrW(AscW("a") + Rnd() * 25)).ToArray())
+    ' The letters of a new Guid's bytes name a folder that no other run, and no run stopped before, holds.
+    Public ReadOnly Data As String = "/tmp/ward" + New String(Guid.NewGuid().ToByteArray().Select(Function(B) ChrW(AscW("a") + B Mod 26)).ToArray())
     Public ReadOnly Folder As String = Data + "/BolnicaNew"
     Public ReadOnly Bus As Stubs.Bus
     Public ReadOnly Dialer As Stubs.Dialer
@@ -51,7 +52,7 @@ Public Class Ward
         Return Bus.Add(Address, Group)
     End Function
 
-    ''' <summary>Starts the program on its own STA thread; with settings present, waits for its main window.</summary>
+    ''' <summary>Starts the program on its own STA thread; with settings present, waits until its main window has loaded.</summary>
     Public Sub Start()
         Dim Before As List(Of Form1) = Application.OpenForms.OfType(Of Form1).ToList()
         Environment.SetEnvironmentVariable("ProgramData", Data)
@@ -59,7 +60,8 @@ Public Class Ward
         UI.SetApartmentState(ApartmentState.STA)
         UI.Start()
         If File.Exists(Folder + "/SystemSet.txt") Then
-            WaitFor(Function() Application.OpenForms.OfType(Of Form1).Any(Function(F) Not Before.Contains(F) AndAlso F.Visible))
+            ' Under Mono a form reads Visible before its Load has run; Load makes the log owner drawn at its end.
+            WaitFor(Function() Application.OpenForms.OfType(Of Form1).Any(Function(F) Not Before.Contains(F) AndAlso F.ListBox1.DrawMode = DrawMode.OwnerDrawFixed))
             Program = Application.OpenForms.OfType(Of Form1).First(Function(F) Not Before.Contains(F))
         End If
     End Sub
