@@ -508,7 +508,9 @@ Public Class Form1
         If ButtMsg <> MemButtMsg Then
             MemButtMsg = ButtMsg
             MemButtCount = 3
-            Call CheckLog(ButtMsg, MyCom.Part.Zone)
+            ' CheckLog recolours the room's buttons, so it runs through Invoke on the form's thread,
+            ' like the other handlers of serial events.
+            Me.Invoke(New Action(Of String, Char)(AddressOf CheckLog), ButtMsg, MyCom.Part.Zone)
         End If
     End Sub
 
