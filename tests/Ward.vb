@@ -60,8 +60,7 @@ Public Class Ward
         UI.SetApartmentState(ApartmentState.STA)
         UI.Start()
         If File.Exists(Folder + "/SystemSet.txt") Then
-            ' Under Mono a form reads Visible before its Load has run; Load makes the log owner drawn at its end.
-            WaitFor(Function() Application.OpenForms.OfType(Of Form1).Any(Function(F) Not Before.Contains(F) AndAlso F.ListBox1.DrawMode = DrawMode.OwnerDrawFixed))
+            WaitFor(Function() Application.OpenForms.OfType(Of Form1).Any(Function(F) Not Before.Contains(F) AndAlso Loaded(F)))
             Program = Application.OpenForms.OfType(Of Form1).First(Function(F) Not Before.Contains(F))
         End If
     End Sub
@@ -74,10 +73,18 @@ Public Class Ward
         Loop
     End Sub
 
-    ''' <summary>The open dialog of type T, once it shows.</summary>
+    ''' <summary>
+    ''' Whether Form shows and its Load has ended: under Mono a form reads Visible before its Load has run, and
+    ''' a call sent with Invoke can run while Load still goes. Mono's Form sets is_loaded once Load returns.
+    ''' </summary>
+    Private Shared Function Loaded(ByVal Form As Form) As Boolean
+        Return Form.Visible AndAlso GetType(Form).GetField("is_loaded", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
+    End Function
+
+    ''' <summary>The open dialog of type T, once it shows and has loaded.</summary>
     Public Function Dialog(Of T As Form)(Optional ByVal Seconds As Integer = 10) As T
-        WaitFor(Function() Application.OpenForms.OfType(Of T).Any(Function(F) F.Visible), Seconds)
-        Dim Found As T = Application.OpenForms.OfType(Of T).First(Function(F) F.Visible)
+        WaitFor(Function() Application.OpenForms.OfType(Of T).Any(Function(F) Loaded(F)), Seconds)
+        Dim Found As T = Application.OpenForms.OfType(Of T).First(Function(F) Loaded(F))
         If Program Is Nothing AndAlso Application.OpenForms.OfType(Of Form1).Any() Then Program = Application.OpenForms.OfType(Of Form1).Last()
         Return Found
     End Function
