@@ -43,5 +43,7 @@ Public Module Devices
                 Console.WriteLine(Help)
             End Try
         Loop
+        RS485.Close()
+        GSM.Close()
     End Sub
 End Module
