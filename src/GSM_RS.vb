@@ -184,10 +184,13 @@ Public Class GSM_RS
         Try
             ' While disabled by no SIM or repeated silence, new messages are dropped, not queued.
             If PostEnabled Then
-                ' Increment first: messages live at 1..postw, and postr counts those already
-                ' answered.
-                postw += CUShort(1)
-                Post(postw) = MyMessage
+                ' Messages live at 1..postw, and postr counts those already answered. The slot is
+                ' filled before postw moves, so with all 100 slots taken the message is dropped and
+                ' postw stays on the last one. The lock keeps the timer's rewind from running between.
+                SyncLock Me
+                    Post(postw + 1) = MyMessage
+                    postw += CUShort(1)
+                End SyncLock
                 ' Ticks every 200 ms while the queue is worked. This applies when the current tick
                 ' restarts the timer.
                 MyTau = 200
@@ -257,16 +260,18 @@ Public Class GSM_RS
                 ' Answer 1 means OK or any unrecognised line, so any data reply acknowledges the
                 ' message.
                 If MyAnswer = 1 Then
-                    postr += 1      ' Send complette
-                    If postr >= postw Then
-                        ' Everything answered: rewind both indices so the next PostWrite starts
-                        ' again at slot 1.
-                        postr = 0
-                        postw = 0
-                        TxState += 1 ' Finish
-                    Else
-                        TxState -= 1
-                    End If
+                    SyncLock Me
+                        postr += 1      ' Send complette
+                        If postr >= postw Then
+                            ' Everything answered: rewind both indices so the next PostWrite starts
+                            ' again at slot 1.
+                            postr = 0
+                            postw = 0
+                            TxState += 1 ' Finish
+                        Else
+                            TxState -= 1
+                        End If
+                    End SyncLock
                 Else
                     ' On silence, NOT READY, NOK or NO SIM, postr is not advanced. The same
                     ' message is sent again after a good TS check.
@@ -327,7 +332,8 @@ Public Class GSM_RS
                 End If
         End Select
         MyTimer.Interval = MyTau
-        MyTimer.Start()
+        ' A port closed while this tick ran stays without ticks until PortOpen starts them again.
+        If MySerialPort.IsOpen() Then MyTimer.Start()
     End Sub
 
     Private Sub MySerialPortDataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles MySerialPort.DataReceived
@@ -343,11 +349,11 @@ Public Class GSM_RS
         End Try
 
         ' Check if message is full received from Modem
-        If InStr(RSInMsg, vbCrLf) Then
-            ' "OK" & vbCrLf becomes "OK" plus a null, which Trim reduces to "OK". Several lines in
-            ' one buffer stay one string and match none of the replies below.
-            InMsg = RSInMsg.Replace(vbCrLf, ControlChars.NullChar)
-            RSInMsg = ""
+        Do While InStr(RSInMsg, vbCrLf)
+            ' Each complete line is handled in turn, and the start of a next line waits for its
+            ' end. "OK" & vbCrLf becomes "OK" plus a null, which Trim reduces to "OK".
+            InMsg = RSInMsg.Substring(0, InStr(RSInMsg, vbCrLf) + 1).Replace(vbCrLf, ControlChars.NullChar)
+            RSInMsg = RSInMsg.Substring(InStr(RSInMsg, vbCrLf) + 1)
             MyInMsg = InMsg
             If Debug = True Then
                 RaiseEvent NewRSSend("Got: " & MyInMsg)
@@ -370,7 +376,7 @@ Public Class GSM_RS
             End If
             ' Read by the timer thread on its next tick.
             MyAnswer = N
-        End If
+        Loop
     End Sub
 
     Public Sub New()

@@ -235,8 +235,13 @@ Public Class RS_485
             ' The group is one hex digit and the address two. For example group 1, address 10 and
             ' message "XX" give "$10AXX".
             PostBuf = String.Format("${0,1:X1}{1,2:X2}" & MyMessage, MyGroup, MyAddress)
-            postw += 1
-            Post(postw) = PostBuf
+            ' The slot is filled before postw moves, so with all 100 slots taken the post is
+            ' dropped and postw stays on the last one. The lock keeps the timer's rewind from
+            ' running between.
+            SyncLock Me
+                Post(postw + 1) = PostBuf
+                postw += 1
+            End SyncLock
         Catch ex As Exception
 
         End Try
@@ -281,13 +286,15 @@ Public Class RS_485
                             If InStr(temp, "000SS0") > 0 Then
                                 MyNomberReceivers = 1
                             End If
-                            postr += 1
-                            If (postr >= postw) Then
-                                postr = 0
-                                postw = 0
-                                TxState = RSState.SEND_TS
-                                MyIndex = 1
-                            End If
+                            SyncLock Me
+                                postr += 1
+                                If (postr >= postw) Then
+                                    postr = 0
+                                    postw = 0
+                                    TxState = RSState.SEND_TS
+                                    MyIndex = 1
+                                End If
+                            End SyncLock
                         Else
                             ' Any other address moves to WAIT_RESPONCE, where the next tick checks
                             ' for its OK.
@@ -314,17 +321,19 @@ Public Class RS_485
                 End If
             Case RSState.WAIT_RESPONCE
                 If (MyAnswer = 1) Then
-                    postr += 1
-                    If (postr >= postw) Then
-                        postr = 0
-                        postw = 0
-                        TxState += 1
-                        MyIndex = 1
-                    Else
-                        ' More posts are queued, so the cycle goes back to BEGIN_CHECK for the
-                        ' next one.
-                        TxState -= 1
-                    End If
+                    SyncLock Me
+                        postr += 1
+                        If (postr >= postw) Then
+                            postr = 0
+                            postw = 0
+                            TxState += 1
+                            MyIndex = 1
+                        Else
+                            ' More posts are queued, so the cycle goes back to BEGIN_CHECK for the
+                            ' next one.
+                            TxState -= 1
+                        End If
+                    End SyncLock
                 Else
                     ' On no answer the post is left unsent and the cycle goes on to the time pass.
                     TxState += 1
@@ -369,6 +378,7 @@ Public Class RS_485
                     ' After the fourth such tick the reader is reported missed and skipped.
                     If (NoResponceCount >= 4) Then
                         NoResponceCount = 0
+                        RCV_NF_Nomber = MyIndex
                         RaiseEvent ReceiverMissed(MySerialPort.PortName, MyIndex)
                         MyIndex += 1
                     End If
@@ -430,7 +440,9 @@ Public Class RS_485
                     TxState = RSState.BEGIN_CHECK
                 End If
         End Select
-        MyTimer.Start()
+        ' A port closed while this tick ran, as after a port problem, stays without ticks until
+        ' PortOpen starts them again.
+        If MySerialPort.IsOpen = True Then MyTimer.Start()
     End Sub
 
     Private Sub MySerialPortDataReceived(sender As Object, e As IO.Ports.SerialDataReceivedEventArgs) Handles MySerialPort.DataReceived
@@ -442,11 +454,12 @@ Public Class RS_485
         Catch ex As Exception
             RaiseEvent ComNotOpen(MySerialPort.PortName)
         End Try
-        ' Input is collected until a CRLF arrives. The CRLF becomes a NUL, and anything before the
+        ' Input is collected until a CRLF arrives. Each complete line is handled in turn, and the
+        ' start of a next line waits for its end. The CRLF becomes a NUL, and anything before the
         ' first "$" is dropped.
-        If (InStr(RSInMsg, vbCrLf) <> 0) Then
-            TempString = RSInMsg.Replace(vbCrLf, vbNullChar)
-            RSInMsg = ""
+        Do While (InStr(RSInMsg, vbCrLf) <> 0)
+            TempString = RSInMsg.Substring(0, InStr(RSInMsg, vbCrLf) + 1).Replace(vbCrLf, vbNullChar)
+            RSInMsg = RSInMsg.Substring(InStr(RSInMsg, vbCrLf) + 1)
             If (InStr(TempString, "$") > 1) Then
                 TempString = Mid(TempString, InStr(TempString, "$"))
             End If
@@ -457,7 +470,7 @@ Public Class RS_485
 
             If InStr(TempString, "$0FEAD") = 1 Then
                 ADR_RCV = True
-                Exit Sub
+                Continue Do
             End If
 
             ' This is tested before OK because "NOK" also contains "OK". Option Compare Text makes
@@ -472,7 +485,7 @@ Public Class RS_485
                         DevAddress = Convert.ToUInt16(Mid(TempString, 2, 3), 16)
                     Catch ex As Exception
                         TempString = ""
-                        Exit Sub
+                        Continue Do
                     End Try
                     MyAnswer = 1
                     NewCommand = vbNullChar
@@ -496,7 +509,7 @@ Public Class RS_485
                     End If
                 End If
             End If
-        End If
+        Loop
     End Sub
 
 End Class

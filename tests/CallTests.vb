@@ -21,6 +21,18 @@ Public Class CallTests
             Assert.EndsWith(vbTab + " - Sector 3 Room 12 Bed 1 " + vbTab + "2" + vbTab + "3", Ward.Log().Last())
             Assert.EndsWith("|2", Ward.Program.ListBox1.Items(Ward.Program.ListBox1.Items.Count - 1))
             Assert.Equal("1", File.ReadAllText(Ward.Folder + "/ButtonCodes/03_12/1_" + Code))
+            ' Two presses where one read ends the first line and starts the second: both are taken.
+            ' The receiver keeps silent meanwhile, so that no poll answer comes between the two reads.
+            Ward.Make("ButtonCodes/03_12/2_BBBBBBBBBBBBBBBB", " ")
+            Ward.Make("ButtonCodes/03_12/3_CCCCCCCCCCCCCCCC", " ")
+            Ward.Bus.Receivers(0).Silent = True
+            Using Line As New IO.Ports.SerialPort(Ward.Data + "/rs485-bus", 19200)
+                Line.Open()
+                Line.Write("$301OK,BBBBBBBBBBBBBBBB,R,1" + vbCrLf + "$301OK,CCCCCCCCCCCCCCCC")
+                Thread.Sleep(100)
+                Line.Write(",R,1" + vbCrLf)
+            End Using
+            Ward.WaitFor(Function() Ward.Room(3, 12).Button2.BackColor = Color.Red And Ward.Room(3, 12).Button3.BackColor = Color.Red)
         End Using
     End Sub
 

@@ -11,11 +11,24 @@ Public Class GsmTests
             Ward.Login()
             Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("TLR9"))
             Thread.Sleep(1000)
+            ' Two slots where one read ends the first line and starts the second: both are kept. They
+            ' come just after a link check's answer, so that no other answer comes between the two reads.
+            Dim Checks As Integer = Ward.Dialer.Heard.Count(Function(Line) Line = "TS")
+            Ward.WaitFor(Function() Ward.Dialer.Heard.Count(Function(Line) Line = "TS") > Checks)
+            Thread.Sleep(50)
+            Using Line As New IO.Ports.SerialPort(Ward.Data + "/gsm-dialer", 9600)
+                Line.Open()
+                Line.Write("6=66:0001" + vbCrLf + "7=77:")
+                Thread.Sleep(100)
+                Line.Write("1000" + vbCrLf)
+            End Using
             Ward.Click(Ward.Program.GSMSettingsToolStripMenuItem)
             Dim Book As GSMSettings = Ward.Dialog(Of GSMSettings)()
             Dim Shown As Func(Of Object()) = Function() {Book.TelBox.Text, Book.DialBox.Checked, Book.AlarmSMSBox.Checked, Book.SysSMSBox.Checked}
             Ward.On(Book, Sub() Book.SectorTextBox.Text = "5")
             Assert.Equal({"", False, True, False}, Shown())
+            Ward.On(Book, Sub() Book.SectorTextBox.Text = "7")
+            Assert.Equal({"77", True, False, False}, Shown())
             Ward.On(Book, Sub() Book.SectorTextBox.Text = "3")
             Assert.Equal({"123", True, False, True}, Shown())
             Ward.On(Book, Sub()
@@ -33,6 +46,13 @@ Public Class GsmTests
         Using Ward As New Ward()
             Ward.Start()
             Dim Status As ToolStripTextBox = Ward.Program.GSMToolStripTextBox
+            ' More lines at once than the queue's 100 slots: the link checks again once they are sent.
+            Ward.On(Ward.Program, Sub()
+                                      For N As Integer = 1 To 101
+                                          Ward.Program.GSMcom.PostWrite("SYS=" + N.ToString)
+                                      Next
+                                  End Sub)
+            Ward.WaitFor(Function() Ward.Dialer.Heard.SkipWhile(Function(Line) Line <> "SYS=1").Contains("TS"), 60)
             Ward.Dialer.NoSim = True
             Ward.WaitFor(Function() Status.Text = "GSM SIM PROBLEM!")
             Ward.Dialer.NoSim = False
@@ -44,7 +64,7 @@ Public Class GsmTests
     End Sub
 
     ''' <summary>J17: when the RS-485 port fails the program logs it, sends one system message, says so
-    ''' and reopens System Settings; the GSM link goes on while the message stays open.</summary>
+    ''' and reopens System Settings, once if cancelled; the GSM link goes on while the message stays open.</summary>
     <Fact>
     Public Sub PortFailureIsReportedAndSettingsReopen()
         Using Ward As New Ward()
@@ -60,6 +80,7 @@ Public Class GsmTests
             Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("SYS=RS-485 Com-port problem!"))
             Thread.Sleep(2000)
             Assert.Single(Ward.Dialer.Heard.Where(Function(Line) Line = "SYS=RS-485 Com-port problem!"))
+            Assert.Empty(Application.OpenForms.OfType(Of SysSettings))
         End Using
     End Sub
 End Class

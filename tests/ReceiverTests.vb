@@ -55,6 +55,13 @@ Public Class ReceiverTests
         Using Ward As New Ward()
             Dim Receiver As Stubs.Bus.Receiver = Ward.Receiver(1, 3)
             Ward.Start()
+            ' More posts at once than the queue's 100 slots: the bus cycle polls again once they are sent.
+            Ward.On(Ward.Program, Sub()
+                                      For N As Integer = 1 To 101
+                                          Ward.Program.MyCom.PostWrite(0, 0, "LC1" + N.ToString)
+                                      Next
+                                  End Sub)
+            Ward.WaitFor(Function() Ward.Bus.Heard.SkipWhile(Function(Line) Line <> "$000LC11").Any(Function(Line) Line.Contains("TS")), 30)
             Receiver.Silent = True
             Ward.WaitFor(Function() Ward.Program.ToolStripTextBox1.Text = "Receiver 1 missed!")
             Ward.WaitFor(Function() Ward.Dialer.Heard.Contains("SYS=Receiver 1 missed!"))
