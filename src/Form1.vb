@@ -484,13 +484,13 @@ Public Class Form1
                     End If
                 Else
                     ' A list of 2 characters or fewer means no room is waiting in the sector.
-                    ' My.Computer.Audio plays one sound for the whole application, so Stop ends
-                    ' whichever alarm is looping.
+                    ' My.Computer.Audio plays one sound for the whole application, so it stops
+                    ' only when no other sector has a room waiting either.
                     If TimeCouner(MyCounter) > 0 Then
                         TimeCouner(MyCounter) = 0
                         MyLCD(MyCounter) = ""
                         MyCom.PostWrite(MyCounter, 0, "PY00")
-                        My.Computer.Audio.Stop()
+                        If Not MyLCD.Any(Function(L) Len(L) > 2) Then My.Computer.Audio.Stop()
                     End If
                 End If
             Next MyCounter
@@ -605,7 +605,7 @@ Public Class Form1
                             ButtonRoomsStruct.Butt1.BackColor = Color.Red
                             ' A room is added to its sector list only once, so calls from several
                             ' beds in the same room show a single code on the display.
-                            If InStr(MyLCD(MySectorNumber), MyBoredCode, CompareMethod.Text) = 0 Then
+                            If LCDIndex(MyLCD(MySectorNumber), MyBoredCode) = 0 Then
                                 MyLCD(MySectorNumber) += MyBoredCode
                             End If
                             If MyLang = 1 Then
@@ -618,7 +618,7 @@ Public Class Form1
 
                         If MyIndex.val1 = 2 Then
                             ButtonRoomsStruct.Butt2.BackColor = Color.Red
-                            If InStr(MyLCD(MySectorNumber), MyBoredCode, CompareMethod.Text) = 0 Then
+                            If LCDIndex(MyLCD(MySectorNumber), MyBoredCode) = 0 Then
                                 MyLCD(MySectorNumber) += MyBoredCode
                             End If
                             If MyLang = 1 Then
@@ -630,7 +630,7 @@ Public Class Form1
                         End If
                         If MyIndex.val1 = 3 Then
                             ButtonRoomsStruct.Butt3.BackColor = Color.Red
-                            If InStr(MyLCD(MySectorNumber), MyBoredCode, CompareMethod.Text) = 0 Then
+                            If LCDIndex(MyLCD(MySectorNumber), MyBoredCode) = 0 Then
                                 MyLCD(MySectorNumber) += MyBoredCode
                             End If
                             If MyLang = 1 Then
@@ -642,7 +642,7 @@ Public Class Form1
                         End If
                         If MyIndex.val1 = 4 Then
                             ButtonRoomsStruct.Butt4.BackColor = Color.Red
-                            If InStr(MyLCD(MySectorNumber), MyBoredCode, CompareMethod.Text) = 0 Then
+                            If LCDIndex(MyLCD(MySectorNumber), MyBoredCode) = 0 Then
                                 MyLCD(MySectorNumber) += MyBoredCode
                             End If
                             If MyLang = 1 Then
@@ -655,7 +655,7 @@ Public Class Form1
                         End If
                         If MyIndex.val1 = 5 Then
                             ButtonRoomsStruct.Butt5.BackColor = Color.Red
-                            If InStr(MyLCD(MySectorNumber), MyBoredCode, CompareMethod.Text) = 0 Then
+                            If LCDIndex(MyLCD(MySectorNumber), MyBoredCode) = 0 Then
                                 MyLCD(MySectorNumber) += MyBoredCode
                             End If
                             If MyLang = 1 Then
@@ -748,11 +748,11 @@ Public Class Form1
                                 End If
                             Next
                             ' reset LCD
-                            If InStr(MyLCD(MySectorNumber), MyBoredCode, CompareMethod.Text) > 0 Then
-                                ' Replacing with Nothing deletes the code. When the list becomes
-                                ' empty the blank display is sent at once, and the next tick then
-                                ' clears the sector's counter and sound.
-                                MyLCD(MySectorNumber) = MyLCD(MySectorNumber).Replace(MyBoredCode, Nothing)
+                            If LCDIndex(MyLCD(MySectorNumber), MyBoredCode) > 0 Then
+                                ' Remove deletes the code. When the list becomes empty the blank
+                                ' display is sent at once, and the next tick then clears the
+                                ' sector's counter and sound.
+                                MyLCD(MySectorNumber) = MyLCD(MySectorNumber).Remove(LCDIndex(MyLCD(MySectorNumber), MyBoredCode) - 1, 3)
                                 If Len(MyLCD(MySectorNumber)) = 0 Then
                                     MyCom.PostWrite(MySectorNumber, 0, "LC1FFF," + Chr(SecPointPosition(MySectorNumber - 1) + 48))
                                 End If
@@ -940,8 +940,9 @@ Public Class Form1
                 MyString = String.Format("WRFE{0,2:X2}", RcvGroup)
                 MyCom.PostWrite(0, RcvAddress, MyString)
                 ' The group is used as a sector here, and 1 is subtracted to index
-                ' SecPointPosition, so it must be 1 to 9.
-                MyCom.PostWrite(RcvGroup, RcvAddress, "LC1FFF," + Chr(SecPointPosition(RcvGroup - 1) + 48))
+                ' SecPointPosition, so only groups 1 to 9 get it. A receiver left at group 0 keeps
+                ' its address on the display.
+                If RcvGroup > 0 Then MyCom.PostWrite(RcvGroup, RcvAddress, "LC1FFF," + Chr(SecPointPosition(RcvGroup - 1) + 48))
             Next
 
         Catch ex As Exception
@@ -1189,6 +1190,17 @@ Public Class Form1
         ' Return the two numbers. If there were problems,
         ' one or both of the numbers could be 0.
         Return Mytemp
+    End Function
+
+    ''' <summary>
+    ''' The one-based place of a room's 3-character code in a sector list, counting whole codes only,
+    ''' or 0. InStr would also find a code across the join of two others, e.g. "212" in "121232".
+    ''' </summary>
+    Private Function LCDIndex(ByVal List As String, ByVal Code As String) As Integer
+        For P As Integer = 1 To Len(List) Step 3
+            If Mid(List, P, 3) = Code Then Return P
+        Next
+        Return 0
     End Function
 
     Private Sub LearnButton(ByVal SectorSender As UInt16, ByVal RoomSender As UInt16, ByVal ButtonSender As UInt16)

@@ -78,6 +78,9 @@ Public Class CallTests
             For Each Room As Integer In {7, 42, 105}
                 Ward.Make("ButtonCodes/03_" + Room.ToString + "/1_" + Room.ToString.PadLeft(16, "C"c), " ")
             Next
+            For Each Room As Integer In {121, 232, 212}
+                Ward.Make("ButtonCodes/04_" + Room.ToString + "/1_" + Room.ToString.PadLeft(16, "D"c), " ")
+            Next
             Ward.Receiver(1, 3)
             Ward.Start()
             For Each Room As Integer In {7, 42, 105}
@@ -90,6 +93,12 @@ Public Class CallTests
             Dim Turns As String() = Shown().Skip(Before).Take(4).ToArray()
             Dim First As Integer = Array.IndexOf({"FF7", "F42", "105"}, Turns(0))
             Assert.Equal(Enumerable.Range(First, 4).Select(Function(i) {"FF7", "F42", "105"}(i Mod 3)), Turns)
+            ' Room 212 spans the join of rooms 121 and 232 in either order, and is still a room of its own.
+            For Each Room As Integer In {121, 232, 212}
+                Ward.Bus.Press(1, Room.ToString.PadLeft(16, "D"c), "0")
+                Ward.WaitFor(Function() Ward.Bus.Receivers(0).Press = "")
+            Next
+            Ward.WaitFor(Function() Ward.Bus.Heard.Contains("$400LC1212,1"), 20)
         End Using
     End Sub
 End Class

@@ -1,6 +1,7 @@
 Public Class ReceiverTests
     ''' <summary>J11: each receiver shows its address and buzzes while its dialog sets its group 1 to 9;
-    ''' the folder is renamed and the group stored in the receiver.</summary>
+    ''' the folder is renamed and the group stored in the receiver. A receiver left at group 0 keeps it,
+    ''' and the next one is still set.</summary>
     <Fact>
     Public Sub EditGroupsStoresEachReceiversGroup()
         Using Ward As New Ward()
@@ -11,26 +12,23 @@ Public Class ReceiverTests
             Ward.Click(Ward.Program.EditReceiverToolStripMenuItem)
             Dim Edit As AddRcvForm = Ward.Dialog(Of AddRcvForm)()
             Assert.Equal({1, 0}, {CInt(Edit.RcvNomber), CInt(Edit.MyGroup)})
-            Ward.On(Edit, Sub()
-                              Edit.TextBox1.Text = "4"
-                              Edit.Button1.PerformClick()
-                          End Sub)
-            Ward.WaitFor(Function() Edit.Visible AndAlso Edit.RcvNomber = 2)
-            Assert.Equal("3", Edit.TextBox1.Text)
             Ward.Program.BeginInvoke(New Action(Sub()
                                                     Edit.TextBox1.Text = "12"
                                                     Edit.Button1.PerformClick()
                                                 End Sub))
             Assert.Equal("Chose Group from 1 to 9!", Ward.Message())
             Assert.True(Edit.Visible)
+            Ward.On(Edit, Sub() Edit.DialogResult = DialogResult.Cancel)
+            Ward.WaitFor(Function() Edit.Visible AndAlso Edit.RcvNomber = 2)
+            Assert.Equal("3", Edit.TextBox1.Text)
             Ward.On(Edit, Sub()
-                              Edit.TextBox1.Text = "3"
+                              Edit.TextBox1.Text = "4"
                               Edit.Button1.PerformClick()
                           End Sub)
-            Ward.WaitFor(Function() Ward.Bus.Heard.Contains("$302LC1FFF,1"))
-            Assert.Equal({"1_4", "2_3"}, Directory.GetDirectories(Ward.Folder + "/Receivers").Select(Function(D) Path.GetFileName(D)).OrderBy(Function(D) D))
-            Assert.Equal({"$001LC11", "$001PY40", "$001WR3E04", "$001PY00", "$001WRFE04", "$401LC1FFF,1"}, Ward.Bus.Heard.Where(Function(Line) Line.Substring(2, 2) = "01" AndAlso Not Line.Contains("TS")))
-            Assert.Equal(4, Ward.Bus.Receivers(0).Group)
+            Ward.WaitFor(Function() Ward.Bus.Heard.Contains("$402LC1FFF,1"))
+            Assert.Equal({"1_0", "2_4"}, Directory.GetDirectories(Ward.Folder + "/Receivers").Select(Function(D) Path.GetFileName(D)).OrderBy(Function(D) D))
+            Assert.Equal({"$001LC11", "$001PY40", "$001WR3E00", "$001PY00", "$001WRFE00"}, Ward.Bus.Heard.Where(Function(Line) Line.Substring(2, 2) = "01" AndAlso Not Line.Contains("TS")))
+            Assert.Equal(4, Ward.Bus.Receivers(1).Group)
         End Using
     End Sub
 
