@@ -118,6 +118,8 @@ Public Class GSMSettings
         If (Not (Me.SectorTextBox.Text = "")) Then
             ' Geting Sector
             MySector = 65535
+            ' Save stays off until this text gives a sector from 0 to 9.
+            Me.SaveButton.Enabled = False
             Try
                 ' Text that is not a number, or is negative, throws when converted to UInt16, so
                 ' MySector stays 65535 and no lookup is requested.
@@ -131,7 +133,7 @@ Public Class GSMSettings
                 If (MySector >= 0 And MySector < 10) Then
                     Me.SaveButton.Enabled = True
                 Else        ' Neveren Nomer
-                    If (Form1.MyLang = 1) Then
+                    If (MyLang = 1) Then
                         If MessageBox.Show("Изберете Сектор от 1 до 9 или Сектор 0 за администратора") = Windows.Forms.DialogResult.OK Then
                             ' Clearing the text raises TextChanged again, and the empty-text check
                             ' above turns that call into a no-op.
@@ -147,7 +149,7 @@ Public Class GSMSettings
                     Exit Sub
                 End If
             Catch ex As Exception
-                If (Form1.MyLang = 1) Then
+                If (MyLang = 1) Then
                     MessageBox.Show("Изберете Сектор от 1 до 9 или Сектор 0 за администратора")
                 Else
                     MessageBox.Show("Chose Sector from 1 to 9 or Sector 0 for the instaler")

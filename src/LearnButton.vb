@@ -1,7 +1,12 @@
 Option Compare Text
 
 Public Class LearnButton
-    Public MyButton As Object = Button1
+    Public ReadOnly Property MyButton As Object
+        Get
+            ' Read when asked: Button1 exists only once InitializeComponent has run.
+            Return Button1
+        End Get
+    End Property
     Public Property OutString As String
         Get
             Return TextBox1.Text
@@ -27,7 +32,7 @@ Public Class LearnButton
             Else
                 Label2.Text = "Press new Button!"
             End If
-            If TextBox1.Text <> "" Then Button1.Enabled = True
+            Button1.Enabled = TextBox1.Text <> ""
         Else
             If Form1.MyLang = 1 Then
                 Label2.Text = "Бутонът ще беде изтрит!"

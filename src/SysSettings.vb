@@ -164,8 +164,8 @@ Public Class SysSettings
         ' whatever order the CheckedChanged handlers ran in.
         If RadioButton1.Checked = True Then MyL = 0 Else MyL = 1
         ' IsNumeric also accepts decimals; Val("2.6") gives 2.6, which is stored as 3 after
-        ' conversion to Short.
-        If Not IsNumeric(TextBox2.Text) Then
+        ' conversion to Short. A value beyond the Short range is refused like text.
+        If Not IsNumeric(TextBox2.Text) OrElse Math.Abs(Val(TextBox2.Text)) > Short.MaxValue Then
             If MyL = 1 Then MessageBox.Show("Времето за реакция трябва да е цяло число", "Грешна стойност") _
             Else MessageBox.Show("Walk duration must be an integer", "Data error")
             TextBox2.Focus()

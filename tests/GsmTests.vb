@@ -29,6 +29,10 @@ Public Class GsmTests
             Assert.Equal({"", False, True, False}, Shown())
             Ward.On(Book, Sub() Book.SectorTextBox.Text = "7")
             Assert.Equal({"77", True, False, False}, Shown())
+            ' A sector out of range after a good one leaves nothing to save.
+            Book.BeginInvoke(New Action(Sub() Book.SectorTextBox.Text = "15"))
+            Assert.Equal("Chose Sector from 1 to 9 or Sector 0 for the instaler", Ward.Message())
+            Assert.False(Book.SaveButton.Enabled)
             Ward.On(Book, Sub() Book.SectorTextBox.Text = "3")
             Assert.Equal({"123", True, False, True}, Shown())
             Ward.On(Book, Sub()

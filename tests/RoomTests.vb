@@ -98,7 +98,11 @@ Public Class RoomTests
             For Each Choice As String In {"Add Button", "Replace", "Remove"}
                 Ward.Program.BeginInvoke(New Action(AddressOf Ward.Room(3, 12).Button1.PerformClick))
                 Dim Learn As LearnButton = Ward.Dialog(Of LearnButton)()
-                Ward.On(Learn, Sub() Learn.ComboBox1.SelectedItem = Choice)
+                ' Remove first: it enables Write at once, which Add and Replace take back until a code comes.
+                Ward.On(Learn, Sub()
+                                   Learn.ComboBox1.SelectedItem = "Remove"
+                                   Learn.ComboBox1.SelectedItem = Choice
+                               End Sub)
                 If Choice <> "Remove" Then
                     Assert.False(Learn.Button1.Enabled)
                     Ward.Bus.Press(1, If(Choice = "Replace", "BBBBBBBBBBBBBBBB", "AAAAAAAAAAAAAAAA"), "0")

@@ -26,14 +26,14 @@ Public Class SettingsTests
         Next
     End Sub
 
-    ''' <summary>J14: Save refuses a walk time that is no number, no COM port and no password, each with
+    ''' <summary>J14: Save refuses a walk time that is no number or too large, no COM port and no password, each with
     ''' its message; a good Save rewrites SystemSet.txt.</summary>
     <Fact>
     Public Sub SaveRefusesBadValuesAndRewritesTheFile()
         Using Ward As New Ward()
             Ward.Start()
             Dim Settings As SysSettings = OpenSettings(Ward, "1234")
-            For Each Bad As String() In {({"x", "rs485", "1234", "Walk duration must be an integer"}), ({"5", "", "1234", "No Com port selected"}), ({"5", "rs485", "", "Password missed"})}
+            For Each Bad As String() In {({"x", "rs485", "1234", "Walk duration must be an integer"}), ({"99999", "rs485", "1234", "Walk duration must be an integer"}), ({"5", "", "1234", "No Com port selected"}), ({"5", "rs485", "", "Password missed"})}
                 Ward.Program.BeginInvoke(New Action(Sub()
                                                         Settings.TextBox2.Text = Bad(0)
                                                         Settings.ComboBox1.Text = If(Bad(1) = "", "", Ward.Data + "/" + Bad(1))
