@@ -26,12 +26,7 @@ Public Class CallTests
             Ward.Make("ButtonCodes/03_12/2_BBBBBBBBBBBBBBBB", " ")
             Ward.Make("ButtonCodes/03_12/3_CCCCCCCCCCCCCCCC", " ")
             Ward.Bus.Receivers(0).Silent = True
-            Using Line As New IO.Ports.SerialPort(Ward.Data + "/rs485-bus", 19200)
-                Line.Open()
-                Line.Write("$301OK,BBBBBBBBBBBBBBBB,R,1" + vbCrLf + "$301OK,CCCCCCCCCCCCCCCC")
-                Thread.Sleep(100)
-                Line.Write(",R,1" + vbCrLf)
-            End Using
+            Ward.Split("rs485-bus", "$301OK,BBBBBBBBBBBBBBBB,R,1" + vbCrLf + "$301OK,CCCCCCCCCCCCCCCC", ",R,1" + vbCrLf)
             Ward.WaitFor(Function() Ward.Room(3, 12).Button2.BackColor = Color.Red And Ward.Room(3, 12).Button3.BackColor = Color.Red)
         End Using
     End Sub

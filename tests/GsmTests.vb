@@ -16,12 +16,7 @@ Public Class GsmTests
             Dim Checks As Integer = Ward.Dialer.Heard.Count(Function(Line) Line = "TS")
             Ward.WaitFor(Function() Ward.Dialer.Heard.Count(Function(Line) Line = "TS") > Checks)
             Thread.Sleep(50)
-            Using Line As New IO.Ports.SerialPort(Ward.Data + "/gsm-dialer", 9600)
-                Line.Open()
-                Line.Write("6=66:0001" + vbCrLf + "7=77:")
-                Thread.Sleep(100)
-                Line.Write("1000" + vbCrLf)
-            End Using
+            Ward.Split("gsm-dialer", "6=66:0001" + vbCrLf + "7=77:", "1000" + vbCrLf)
             Ward.Click(Ward.Program.GSMSettingsToolStripMenuItem)
             Dim Book As GSMSettings = Ward.Dialog(Of GSMSettings)()
             Dim Shown As Func(Of Object()) = Function() {Book.TelBox.Text, Book.DialBox.Checked, Book.AlarmSMSBox.Checked, Book.SysSMSBox.Checked}

@@ -128,6 +128,16 @@ Public Class Ward
         Return Found
     End Function
 
+    ''' <summary>Writes First, then Rest, into the program's port from the far end FarEnd, so that they come as two reads.</summary>
+    Public Sub Split(ByVal FarEnd As String, ByVal First As String, ByVal Rest As String)
+        Using Line As New IO.Ports.SerialPort(Data + "/" + FarEnd)
+            Line.Open()
+            Line.Write(First)
+            Thread.Sleep(100)
+            Line.Write(Rest)
+        End Using
+    End Sub
+
     ''' <summary>The event log's lines.</summary>
     Public Function Log() As String()
         Return Lines("EventLog.txt")
