@@ -748,11 +748,12 @@ Public Class Form1
                                 End If
                             Next
                             ' reset LCD
-                            If LCDIndex(MyLCD(MySectorNumber), MyBoredCode) > 0 Then
+                            Dim CodePlace As Integer = LCDIndex(MyLCD(MySectorNumber), MyBoredCode)
+                            If CodePlace > 0 Then
                                 ' Remove deletes the code. When the list becomes empty the blank
                                 ' display is sent at once, and the next tick then clears the
                                 ' sector's counter and sound.
-                                MyLCD(MySectorNumber) = MyLCD(MySectorNumber).Remove(LCDIndex(MyLCD(MySectorNumber), MyBoredCode) - 1, 3)
+                                MyLCD(MySectorNumber) = MyLCD(MySectorNumber).Remove(CodePlace - 1, 3)
                                 If Len(MyLCD(MySectorNumber)) = 0 Then
                                     MyCom.PostWrite(MySectorNumber, 0, "LC1FFF," + Chr(SecPointPosition(MySectorNumber - 1) + 48))
                                 End If

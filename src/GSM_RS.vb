@@ -352,8 +352,9 @@ Public Class GSM_RS
         Do While InStr(RSInMsg, vbCrLf)
             ' Each complete line is handled in turn, and the start of a next line waits for its
             ' end. "OK" & vbCrLf becomes "OK" plus a null, which Trim reduces to "OK".
-            InMsg = RSInMsg.Substring(0, InStr(RSInMsg, vbCrLf) + 1).Replace(vbCrLf, ControlChars.NullChar)
-            RSInMsg = RSInMsg.Substring(InStr(RSInMsg, vbCrLf) + 1)
+            Dim LineLength As Integer = InStr(RSInMsg, vbCrLf) + 1
+            InMsg = RSInMsg.Substring(0, LineLength).Replace(vbCrLf, ControlChars.NullChar)
+            RSInMsg = RSInMsg.Substring(LineLength)
             MyInMsg = InMsg
             If Debug = True Then
                 RaiseEvent NewRSSend("Got: " & MyInMsg)

@@ -458,8 +458,9 @@ Public Class RS_485
         ' start of a next line waits for its end. The CRLF becomes a NUL, and anything before the
         ' first "$" is dropped.
         Do While (InStr(RSInMsg, vbCrLf) <> 0)
-            TempString = RSInMsg.Substring(0, InStr(RSInMsg, vbCrLf) + 1).Replace(vbCrLf, vbNullChar)
-            RSInMsg = RSInMsg.Substring(InStr(RSInMsg, vbCrLf) + 1)
+            Dim LineLength As Integer = InStr(RSInMsg, vbCrLf) + 1
+            TempString = RSInMsg.Substring(0, LineLength).Replace(vbCrLf, vbNullChar)
+            RSInMsg = RSInMsg.Substring(LineLength)
             If (InStr(TempString, "$") > 1) Then
                 TempString = Mid(TempString, InStr(TempString, "$"))
             End If
