@@ -9,7 +9,7 @@ Public Class CallTests
         Return Started
     End Function
 
-    ''' <summary>J7: a learned bed pressed turns red, shows on its sector's display, buzzes, logs in
+    ''' <summary>A learned bed pressed turns red, shows on its sector's display, buzzes, logs in
     ''' orange and, in "immediately" mode, alarms the dialer at once.</summary>
     <Fact>
     Public Sub BedCallAlarmsItsSector()
@@ -31,7 +31,7 @@ Public Class CallTests
         End Using
     End Sub
 
-    ''' <summary>J8: a call left open for the walk time buzzes overdue, logs in red and, in "overtime"
+    ''' <summary>A call left open for the walk time buzzes overdue, logs in red and, in "overtime"
     ''' mode, only then alarms the dialer.</summary>
     <Fact>
     Public Sub OverdueCallAlarmsAfterTheWalkTime()
@@ -45,7 +45,7 @@ Public Class CallTests
         End Using
     End Sub
 
-    ''' <summary>J9: bed 6 resets the room: beds recoloured from their zones, the code taken off the
+    ''' <summary>Bed 6 resets the room: beds recoloured from their zones, the code taken off the
     ''' display, a blue log line, and the buzzer off once the sector has no call left.</summary>
     <Fact>
     Public Sub ResetButtonEndsTheRoomsCall()

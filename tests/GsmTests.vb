@@ -1,5 +1,5 @@
 Public Class GsmTests
-    ''' <summary>J15: the phone book read from the dialer shows per sector, an empty number too; a
+    ''' <summary>The phone book read from the dialer shows per sector, an empty number too; a
     ''' changed slot is written back.</summary>
     <Fact>
     Public Sub PhoneBookIsReadAndAChangedSlotWritten()
@@ -39,7 +39,7 @@ Public Class GsmTests
         End Using
     End Sub
 
-    ''' <summary>J16: the menu box follows the dialer: SIM out, SIM back, then no answer at all.</summary>
+    ''' <summary>The menu box follows the dialer: SIM out, SIM back, then no answer at all.</summary>
     <Fact>
     Public Sub StatusFollowsTheDialer()
         Using Ward As New Ward()
@@ -62,7 +62,7 @@ Public Class GsmTests
         End Using
     End Sub
 
-    ''' <summary>J17: when the RS-485 port fails the program logs it, sends one system message, says so
+    ''' <summary>When the RS-485 port fails the program logs it, sends one system message, says so
     ''' and reopens System Settings, once if cancelled; the GSM link goes on while the message stays open.</summary>
     <Fact>
     Public Sub PortFailureIsReportedAndSettingsReopen()

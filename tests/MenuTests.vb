@@ -3,7 +3,7 @@ Public Class MenuTests
         Return {Program.VievToolStripMenuItem.Enabled, Program.EditButtonToolStripMenuItem.Enabled, Program.SystemSetingsToolStripMenuItem.Enabled, Program.GSMSettingsToolStripMenuItem.Enabled}
     End Function
 
-    ''' <summary>J3: a wrong password keeps Login open and empties it; the right one, in any case, enables
+    ''' <summary>A wrong password keeps Login open and empties it; the right one, in any case, enables
     ''' the menus; Logout disables them again.</summary>
     <Fact>
     Public Sub LoginNeedsThePasswordAndLogoutUndoesIt()
@@ -28,7 +28,7 @@ Public Class MenuTests
         End Using
     End Sub
 
-    ''' <summary>J10: View events lists every logged event, or those of the sector chosen.</summary>
+    ''' <summary>View events lists every logged event, or those of the sector chosen.</summary>
     <Fact>
     Public Sub ViewEventsFiltersBySector()
         Using Ward As New Ward()

@@ -1,5 +1,5 @@
 Public Class ReceiverTests
-    ''' <summary>J11: each receiver shows its address and buzzes while its dialog sets its group 1 to 9;
+    ''' <summary>Each receiver shows its address and buzzes while its dialog sets its group 1 to 9;
     ''' the folder is renamed and the group stored in the receiver. A receiver left at group 0 keeps it,
     ''' and the next one is still set.</summary>
     <Fact>
@@ -32,7 +32,7 @@ Public Class ReceiverTests
         End Using
     End Sub
 
-    ''' <summary>J12: Reset Receivers leaves only the folder 1_0 and makes every receiver forget its address.</summary>
+    ''' <summary>Reset Receivers leaves only the folder 1_0 and makes every receiver forget its address.</summary>
     <Fact>
     Public Sub ResetReceiversForgetsAddresses()
         Using Ward As New Ward()
@@ -46,7 +46,7 @@ Public Class ReceiverTests
         End Using
     End Sub
 
-    ''' <summary>J13: a silent receiver is reported once, to the window and the dialer, and "Connected"
+    ''' <summary>A silent receiver is reported once, to the window and the dialer, and "Connected"
     ''' when it answers again; while logged in a new receiver is found and gets its folder.</summary>
     <Fact>
     Public Sub BusSupervisesAndDiscoversReceivers()

@@ -1,5 +1,5 @@
 Public Class RoomTests
-    ''' <summary>J2: one panel per room folder, labelled from the folder name, beds coloured from their files.</summary>
+    ''' <summary>One panel per room folder, labelled from the folder name, beds coloured from their files.</summary>
     <Fact>
     Public Sub StartDrawsRoomsFromTheirFolders()
         Using Ward As New Ward()
@@ -31,7 +31,7 @@ Public Class RoomTests
         End Using
     End Sub
 
-    ''' <summary>J4: Add Room creates the room's folder and panel; bad and duplicate rooms are refused.</summary>
+    ''' <summary>Add Room creates the room's folder and panel; bad and duplicate rooms are refused.</summary>
     <Fact>
     Public Sub AddRoomCreatesFolderAndRefusesBadOrDuplicateRooms()
         Using Ward As New Ward()
@@ -63,7 +63,7 @@ Public Class RoomTests
         End Using
     End Sub
 
-    ''' <summary>J5: Remove Room lists the rooms and deletes only the chosen one; nothing chosen deletes nothing.</summary>
+    ''' <summary>Remove Room lists the rooms and deletes only the chosen one; nothing chosen deletes nothing.</summary>
     <Fact>
     Public Sub RemoveRoomDeletesOnlyTheChosenRoom()
         Using Ward As New Ward()
@@ -86,7 +86,7 @@ Public Class RoomTests
         End Using
     End Sub
 
-    ''' <summary>J6: a bed learns a new code from the bus, then replaces it, then loses it.</summary>
+    ''' <summary>A bed learns a new code from the bus, then replaces it, then loses it.</summary>
     <Fact>
     Public Sub BedButtonIsLearnedReplacedAndRemoved()
         Using Ward As New Ward()

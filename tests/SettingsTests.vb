@@ -26,7 +26,7 @@ Public Class SettingsTests
         Next
     End Sub
 
-    ''' <summary>J14: Save refuses a walk time that is no number or too large, no COM port and no password, each with
+    ''' <summary>Save refuses a walk time that is no number or too large, no COM port and no password, each with
     ''' its message; a good Save rewrites SystemSet.txt.</summary>
     <Fact>
     Public Sub SaveRefusesBadValuesAndRewritesTheFile()

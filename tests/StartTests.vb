@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class StartTests
-    ''' <summary>J1: an empty data folder gets the default settings, a log line and System Settings; Save
+    ''' <summary>An empty data folder gets the default settings, a log line and System Settings; Save
     ''' writes the settings, opens the ports and talks to the bus and the dialer.</summary>
     <Fact>
     Public Sub FirstStartWritesDefaultsAndOpensPortsOnSave()
@@ -26,7 +26,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ''' <summary>J18: closing the main window logs "System Stopped" and ends the program's process.</summary>
+    ''' <summary>Closing the main window logs "System Stopped" and ends the program's process.</summary>
     <Fact>
     Public Sub ClosingLogsAndEndsTheProgram()
         Using Ward As New Ward()
