@@ -239,8 +239,8 @@ Public Class Form1
         End If
 
         ' Index 0 is never used. Sectors 1 to 9 are addressed directly by the timer loop.
-        ReDim MyLCD(9)
-        ReDim TimeCouner(9)
+        ReDim MyLCD(MaxSector)
+        ReDim TimeCouner(MaxSector)
         Try
             Dim MyReceiversDir As New DirectoryInfo(ReceiversDir)
             If Directory.Exists(ReceiversDir) Then
@@ -415,7 +415,7 @@ Public Class Form1
             End If
             Dim MyCounter As UInt16
 
-            For MyCounter = 1 To 9
+            For MyCounter = 1 To MaxSector
                 Dim k As UInt16 = Len(MyLCD(MyCounter))
 
                 If k > 2 Then ' If LCD has code
