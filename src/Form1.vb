@@ -1184,7 +1184,7 @@ Public Class Form1
         Loop
 
         Do While CharIndex < myString.Length AndAlso IsNumeric(myString.Chars(CharIndex))
-            Mytemp.val2 = CULng(Mytemp.val2 * 10 + Asc(myString.Chars(CharIndex)) - 48)
+            Mytemp.val2 = Mytemp.val2 * 10 + Asc(myString.Chars(CharIndex)) - 48
 
             CharIndex += 1
         Loop

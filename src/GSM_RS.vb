@@ -189,7 +189,7 @@ Public Class GSM_RS
                 ' postw stays on the last one. The lock keeps the timer's rewind from running between.
                 SyncLock Me
                     Post(postw + 1) = MyMessage
-                    postw += CUShort(1)
+                    postw += 1
                 End SyncLock
                 ' Ticks every 200 ms while the queue is worked. This applies when the current tick
                 ' restarts the timer.
