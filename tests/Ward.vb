@@ -202,6 +202,9 @@ Public Class Ward
                            Main.MyTimer.Stop()
                            ' A looping alarm sound would keep Mono from ending after the last test.
                            WindowsApplication1.My.Computer.Audio.Stop()
+                           ' The GSM dialog, which the program keeps, owns the message boxes it showed: left to Mono's
+                           ' finalizer at exit, it lays itself out after its fonts are gone and the process fails.
+                           Main.MyForm5.Dispose()
                            ' Closing Form1 ends the process (End): it closes here without its closing handler.
                            Dim Closing As MethodInfo = GetType(Form1).GetMethod("Form1_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
                            RemoveHandler Main.FormClosing, [Delegate].CreateDelegate(GetType(FormClosingEventHandler), Main, Closing)
